@@ -39,13 +39,15 @@ Public Class UC_DataBaseSelectTests
     End Function
 
     <Fact>
-    Public Sub TypeBox_ShowsExactlyOneMatchingPanel()
+    Public Sub TypeBox_ShowsExactlyOneMatchingPanel_AndFileButtonsHaveTheirImage()
         Dim typeBox As ComboBox = Part(Of ComboBox)("COMB_DBType")
         Assert.Equal({"PAN_DBConn_Access"}, VisiblePanels())
         typeBox.SelectedIndex = 2
         Assert.Equal({"PAN_DBConn_SQLite"}, VisiblePanels())
         typeBox.SelectedIndex = 1
         Assert.Equal({"PAN_DBConn_OleDb"}, VisiblePanels())
+        Assert.Equal(New Size(16, 16), Part(Of Button)("CMD_DbConn_AccessFileSelect").Image.Size)
+        Assert.Equal(New Size(16, 16), Part(Of Button)("CMD_DbConn_SQLiteFileSelect").Image.Size)
     End Sub
 
     <Fact>
