@@ -1,6 +1,5 @@
 ' Typed access to the resources of My Project/Resources.resx.
 
-
 Namespace My.Resources
 
     ''' <summary>
