@@ -8,8 +8,7 @@ Friend Module TestDb
 
     Friend Function NewFile() As String
         Dim retVal As String = Path.Combine(Path.GetTempPath(), "torterio-" & Guid.NewGuid.ToString("N") & ".sqlite")
-        Dim db As New ISHDBObject(ISHDBConnTools.SQLiteFileToOLEConnectionString(retVal))
-        db.Open()
+        Dim db As ISHDBObject = Open(retVal)
         Execute(db, "CREATE TABLE t (id INTEGER PRIMARY KEY, name TEXT, flag INTEGER)")
         Execute(db, "INSERT INTO t (id, name, flag) VALUES (1, 'a', 0), (2, 'b', 0)")
         db.myFinalize()
