@@ -193,13 +193,13 @@ Public Class ISHDBObject
     End Property
 
     ''' <summary>
-    ''' Creates the transaction once and caches it. pDbTransAction is never cleared in this class,
-    ''' so every later call returns the same object, even after Commit or Dispose. The connection
-    ''' must already be open, because the provider's BeginTransaction runs right away.
+    ''' Creates the transaction and caches it. Later calls return the same object until it has been
+    ''' committed or disposed; then a new one is created. The connection must already be open,
+    ''' because the provider's BeginTransaction runs right away.
     ''' </summary>
     Public Function BeginTransaction() As TORTERIODbTransaction
 
-        If pDbTransAction Is Nothing Then
+        If pDbTransAction Is Nothing OrElse pDbTransAction.pFinished Then
             pDbTransAction = New ISHDBObject.TORTERIODbTransaction(Me)
         End If
 
@@ -811,6 +811,10 @@ Public Class ISHDBObject
 
         Friend pDbTransactionOLEDB As OleDbTransaction = Nothing
         Friend pDbTransactionSQLITE As SQLiteTransaction = Nothing
+        ''' <summary>
+        ''' Set by Commit and Dispose, so that BeginTransaction starts a new transaction.
+        ''' </summary>
+        Friend pFinished As Boolean = False
 
         ''' <summary>
         ''' Starts the provider transaction at once, so the connection must be open. Calling this
@@ -849,6 +853,7 @@ Public Class ISHDBObject
                         pDbTransactionSQLITE.Commit()
                     End If
             End Select
+            pFinished = True
 
         End Sub
 
@@ -874,6 +879,7 @@ Public Class ISHDBObject
                         pDbTransactionSQLITE = Nothing
                     End If
             End Select
+            pFinished = True
         End Sub
     End Class
 

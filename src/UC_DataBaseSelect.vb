@@ -72,7 +72,7 @@ Public Class UC_DataBaseSelect
         ' Moves focus off the text boxes so their Leave handlers commit typed text first. Errors
         ' in the rest of this handler are ignored.
         Me.COMB_DBType.Focus()
-        If sender.Name.ToUpper Like "*ACCESSFILE" Then
+        If sender.Name.ToUpper Like "*ACCESSFILESELECT" Then
             If Me.TXT_DbConn_AccessFullFileName.Text.Length > 0 Then
                 Me.FOpenDia_DbConn_OpenAccessFile.FileName = Me.TXT_DbConn_AccessFullFileName.Text
             End If
@@ -80,7 +80,7 @@ Public Class UC_DataBaseSelect
             If res = Windows.Forms.DialogResult.OK Then
                 Me.AccessFullFileName = Me.FOpenDia_DbConn_OpenAccessFile.FileName()
             End If
-        ElseIf sender.Name.ToUpper Like "*SQLITEFILE" Then
+        ElseIf sender.Name.ToUpper Like "*SQLITEFILESELECT" Then
             If Me.TXT_DbConn_SQLiteFullFileName.Text.Length > 0 Then
                 Me.FOpenDia_DbConn_OpenSQLiteFile.FileName = Me.TXT_DbConn_SQLiteFullFileName.Text
             End If
@@ -226,11 +226,13 @@ Public Class UC_DataBaseSelect
         On Error GoTo 0
     End Function
     ''' <summary>
-    ''' Errors are logged, never thrown, and Nothing comes back when the check fails. Setting a file
+    ''' Errors are logged, never thrown, and Nothing comes back when the file name is invalid or the
+    ''' check fails. Setting a file
     ''' name also changes the control's visible type and fields.
     ''' </summary>
     Public Function GetNewConnection(ByVal FileName As String) As ISHDBObject
         Dim retVal As ISHDBObject = Nothing
+        Dim FileNameOK As Boolean = False
 
         If FileName IsNot Nothing AndAlso FileName.Trim.Length > 0 Then
             ' kann auch SQLite und OleDB sein
@@ -239,8 +241,10 @@ Public Class UC_DataBaseSelect
                 ' example, " Data.MDB" counts as Access.
                 If FileName.Trim.ToUpper.EndsWith(".MDB") Then
                     Me.AccessFullFileName = FileName
+                    FileNameOK = True
                 ElseIf FileName.Trim.ToUpper.EndsWith(".SQLITE") Then
                     Me.SQLiteFullFileName = FileName
+                    FileNameOK = True
                 Else
                     TORTERIOMessaging.MessageAdd("Ungültiger DB-FileName '" & FileName & "' (muss MDB oder SQLITE sein)", "TORTERIO.TORTERIOTools.ISHDBConnSelect.UC_DataBaseSelect.GetConnection", Nothing, TORTERIOMessaging.MsgTypes.Undefined, False, Nothing)
                 End If
@@ -253,7 +257,7 @@ Public Class UC_DataBaseSelect
         Dim ErrTxt As String = DBConn_CanConnect()
         If ErrTxt.Length > 0 Then
             TORTERIOMessaging.MessageAdd(ErrTxt, "TORTERIO.TORTERIOTools.ISHDBConnSelect.UC_DataBaseSelect.GetConnection", Nothing, TORTERIOMessaging.MsgTypes.Undefined, False, Nothing)
-        Else
+        ElseIf FileNameOK Then
             Dim dbConn As ISHDBObject = ISHDBConnTools.getConnection(Me.ConnectionString, False)
             If dbConn IsNot Nothing Then
                 retVal = dbConn

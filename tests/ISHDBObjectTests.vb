@@ -89,6 +89,9 @@ Public Class ISHDBObjectTests
         Assert.Equal(1, New ISHDBObject.TORTERIODbCommand("DELETE * FROM t WHERE id=1", db, trans).ExecuteNonQuery())
         Assert.Equal(1L, New ISHDBObject.TORTERIODbCommand("SELECT COUNT(*) FROM t", db, trans).ExecuteScalar())
         trans.Commit()
+        Dim again As ISHDBObject.TORTERIODbTransaction = db.BeginTransaction()
+        Call New ISHDBObject.TORTERIODbCommand("DELETE FROM t", db, again).ExecuteNonQuery()
+        again.Dispose()
         db.myFinalize()
 
         Assert.Equal(1L, TestDb.Scalar(TestDb.Open(fileName), "SELECT COUNT(*) FROM t"))
@@ -101,6 +104,7 @@ Public Class ISHDBObjectTests
         Call New ISHDBObject.TORTERIODbCommand("DELETE FROM t", db, trans).ExecuteNonQuery()
         trans.Dispose()
         trans.Commit()
+        Assert.NotSame(trans, db.BeginTransaction())
 
         Assert.Equal(2L, TestDb.Scalar(db, "SELECT COUNT(*) FROM t"))
     End Sub

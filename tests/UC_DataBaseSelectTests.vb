@@ -51,6 +51,24 @@ Public Class UC_DataBaseSelectTests
     End Sub
 
     <Fact>
+    Public Sub FileButtons_OpenTheirFileDialogs()
+        Dim titles As New List(Of String)
+        Dim closer As New Timer With {.Interval = 200}
+        AddHandler closer.Tick, Sub()
+                                    For Each dialog As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot pForm).ToArray()
+                                        titles.Add(dialog.Text)
+                                        dialog.Close()
+                                    Next
+                                End Sub
+        closer.Start()
+        Part(Of Button)("CMD_DbConn_AccessFileSelect").PerformClick()
+        Part(Of ComboBox)("COMB_DBType").SelectedIndex = 2
+        Part(Of Button)("CMD_DbConn_SQLiteFileSelect").PerformClick()
+        closer.Dispose()
+        Assert.Equal({"Select MS-Access File", "Select SQLite-File"}, titles)
+    End Sub
+
+    <Fact>
     Public Sub FileNames_GiveConnectionStrings()
         Dim fileName As String = TestDb.NewFile()
         Part(Of ComboBox)("COMB_DBType").SelectedIndex = 2
@@ -97,6 +115,7 @@ Public Class UC_DataBaseSelectTests
         Assert.Contains("muss MDB oder SQLITE sein", messages(0))
         Assert.Equal("No Access-FileName defined" & vbNewLine, messages(1))
 
+        pControl.SQLiteFullFileName = TestDb.NewFile()
         messages = Logged(Sub() db = pControl.GetNewConnection("/nowhere/x.sqlite"))
         Assert.Null(db)
         Assert.Contains("Datei existiert nicht", messages(0))
