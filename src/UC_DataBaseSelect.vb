@@ -227,8 +227,7 @@ Public Class UC_DataBaseSelect
     End Function
     ''' <summary>
     ''' Errors are logged, never thrown, and Nothing comes back when the file name is invalid or the
-    ''' check fails. Setting a file
-    ''' name also changes the control's visible type and fields.
+    ''' check fails. Setting a file name also changes the control's visible type and fields.
     ''' </summary>
     Public Function GetNewConnection(ByVal FileName As String) As ISHDBObject
         Dim retVal As ISHDBObject = Nothing
