@@ -13,7 +13,7 @@ Public Class ISHDBObject
     Private pFileName As String = ""
 
     Private pConnectionString As String = ""
-    Private pDbConnType As Integer = -1
+    Private pDbConnType As DBConnType = DBConnType.unknown
     Private pDbConnOLEDB As OleDbConnection = Nothing
     Private pDbConnSQLITE As SQLiteConnection = Nothing
     Private pDbTransAction As TORTERIODbTransaction = Nothing

@@ -21,7 +21,7 @@ Public Class UC_DataBaseSelect
     Private Sub InitializeValues()
         ' Selecting an index fires SelectedIndexChanged. That hides and undocks the panels the
         ' designer left visible and fill-docks the Access panel.
-        COMB_DBType.SelectedIndex = 0
+        COMB_DBType.SelectedIndex = DBConnType.MSAccess
     End Sub
 #End Region
 

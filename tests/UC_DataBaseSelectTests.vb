@@ -42,9 +42,9 @@ Public Class UC_DataBaseSelectTests
     Public Sub TypeBox_ShowsExactlyOneMatchingPanel_AndFileButtonsHaveTheirImage()
         Dim typeBox As ComboBox = Part(Of ComboBox)("COMB_DBType")
         Assert.Equal({"PAN_DBConn_Access"}, VisiblePanels())
-        typeBox.SelectedIndex = 2
+        typeBox.SelectedIndex = UC_DataBaseSelect.DBConnType.SQLite
         Assert.Equal({"PAN_DBConn_SQLite"}, VisiblePanels())
-        typeBox.SelectedIndex = 1
+        typeBox.SelectedIndex = UC_DataBaseSelect.DBConnType.OleDb
         Assert.Equal({"PAN_DBConn_OleDb"}, VisiblePanels())
         Assert.Equal(New Size(16, 16), Part(Of Button)("CMD_DbConn_AccessFileSelect").Image.Size)
         Assert.Equal(New Size(16, 16), Part(Of Button)("CMD_DbConn_SQLiteFileSelect").Image.Size)
@@ -62,7 +62,7 @@ Public Class UC_DataBaseSelectTests
                                 End Sub
         closer.Start()
         Part(Of Button)("CMD_DbConn_AccessFileSelect").PerformClick()
-        Part(Of ComboBox)("COMB_DBType").SelectedIndex = 2
+        Part(Of ComboBox)("COMB_DBType").SelectedIndex = UC_DataBaseSelect.DBConnType.SQLite
         Part(Of Button)("CMD_DbConn_SQLiteFileSelect").PerformClick()
         closer.Dispose()
         Assert.Equal({"Select MS-Access File", "Select SQLite-File"}, titles)
@@ -71,7 +71,7 @@ Public Class UC_DataBaseSelectTests
     <Fact>
     Public Sub FileNames_GiveConnectionStrings()
         Dim fileName As String = TestDb.NewFile()
-        Part(Of ComboBox)("COMB_DBType").SelectedIndex = 2
+        Part(Of ComboBox)("COMB_DBType").SelectedIndex = UC_DataBaseSelect.DBConnType.SQLite
         Dim box As TextBox = Part(Of TextBox)("TXT_DbConn_SQLiteFullFileName")
         box.Focus()
         box.Text = fileName
