@@ -257,10 +257,7 @@ Public Class UC_DataBaseSelect
         If ErrTxt.Length > 0 Then
             TORTERIOMessaging.MessageAdd(ErrTxt, "TORTERIO.TORTERIOTools.ISHDBConnSelect.UC_DataBaseSelect.GetConnection", Nothing, TORTERIOMessaging.MsgTypes.Undefined, False, Nothing)
         ElseIf FileNameOK Then
-            Dim dbConn As ISHDBObject = ISHDBConnTools.getConnection(Me.ConnectionString, False)
-            If dbConn IsNot Nothing Then
-                retVal = dbConn
-            End If
+            retVal = ISHDBConnTools.getConnection(Me.ConnectionString, False)
         End If
         Return retVal
     End Function
