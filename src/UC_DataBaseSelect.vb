@@ -57,12 +57,12 @@ Public Class UC_DataBaseSelect
             Me.AccessFullFileName = Me.TXT_DbConn_AccessFullFileName.Text
         End If
     End Sub
-    Private Sub TXT_OleDb_ConnStr_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TXT_DbConn_OleDbConnStr.Leave
+    Private Sub TXT_DbConn_OleDbConnStr_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TXT_DbConn_OleDbConnStr.Leave
         If COMB_DBType.SelectedIndex = DBConnType.OleDb Then
             Me.ConnectionString = Me.TXT_DbConn_OleDbConnStr.Text
         End If
     End Sub
-    Private Sub TXT_DbConn_sqliteFullFileName_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TXT_DbConn_SQLiteFullFileName.Leave
+    Private Sub TXT_DbConn_SQLiteFullFileName_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TXT_DbConn_SQLiteFullFileName.Leave
         If COMB_DBType.SelectedIndex = DBConnType.SQLite Then
             Me.SQLiteFullFileName = Me.TXT_DbConn_SQLiteFullFileName.Text
         End If
